@@ -572,7 +572,7 @@ Public Class frmMain
                 Try
                     Tags_List = New ArrayList
 
-                    For Each tag In Tags
+                    For Each tag As Object In Tags
                         If Tags_Dictionary.ContainsKey(tag.ToString) Then
                             Tags_List.Add(Tags_Dictionary.Item(tag.ToString))
                         Else
@@ -636,7 +636,7 @@ Public Class frmMain
 
 
                 ' Mapped tags get a "Tags: " prefix, while unknown ids are listed bare.
-                For Each tag In Tags
+                For Each tag As Object In Tags
                     If Tags_Dictionary.ContainsKey(tag.ToString) Then
                         lstAlbumDetails.Items.Add("Tags: " & Tags_Dictionary.Item(tag.ToString))
                     Else
