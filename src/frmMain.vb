@@ -528,7 +528,7 @@ Public Class frmMain
             Styles = RegExpValArr("Styles \""(.*?)\""", fseFileConent)
             Genres = RegExpValArr("Genre \""(.*?)\""", fseFileConent)
             MetStyles = RegExpValArr("MetaStyle \""(.*?)\""", fseFileConent)
-            Styles2 = RegExpValArr("Style \""(.*?)\""", fseFileConent)
+            Styles2 = RegExpValArr("(?<!Meta)Style \""(.*?)\""", fseFileConent)
 
             StyleMergeList = New ArrayList
 
