@@ -982,7 +982,7 @@ Public Class frmMain
             'Get file from url....
             Dim myRequest As HttpWebRequest = WebRequest.Create(fullURL)
             Dim myResponse As HttpWebResponse = myRequest.GetResponse()
-            Dim myReader As New IO.StreamReader(myResponse.GetResponseStream)
+            Using myReader As New IO.StreamReader(myResponse.GetResponseStream)
 
             DebugMessage("Reading core.")
             Application.DoEvents()
@@ -993,6 +993,7 @@ Public Class frmMain
                     Exit Do
                 End Try
             Loop
+            End Using
 
         Catch ex As Exception
             DebugMessage(ex.Message)
@@ -1028,7 +1029,7 @@ Public Class frmMain
 
             Dim myRequest As HttpWebRequest = WebRequest.Create(fullURL)
             Dim myResponse As HttpWebResponse = myRequest.GetResponse()
-            Dim myReader As New IO.StreamReader(myResponse.GetResponseStream)
+            Using myReader As New IO.StreamReader(myResponse.GetResponseStream)
 
             Try
                 Return myReader.ReadToEnd()
@@ -1038,6 +1039,7 @@ Public Class frmMain
                 DebugMessage("Failed to read data from: " & fullURL)
                 Return ""
             End Try
+            End Using
 
         Catch ex As Exception
             DebugMessage(ex.Message)
@@ -1054,10 +1056,12 @@ Public Class frmMain
         Try
 
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(fullURL)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim responseStream As System.IO.Stream = response.GetResponseStream()
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim responseStream As System.IO.Stream = response.GetResponseStream()
 
-            Return System.Drawing.Image.FromStream(responseStream)
+                ' The copy keeps the image usable once the response, and its connection, is closed.
+                Return New System.Drawing.Bitmap(System.Drawing.Image.FromStream(responseStream))
+            End Using
 
         Catch ex As Exception
             Return Nothing
