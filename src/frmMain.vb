@@ -588,7 +588,7 @@ Public Class frmMain
                          bitsPerSample(0).ToString() & """,""" &
                          sampleRates(0).ToString() & """,""" &
                          FileTypes(0).ToString() & """,""" &
-                         System.IO.Path.GetDirectoryName(FSEPath).Remove(0, System.IO.Path.GetDirectoryName(FSEPath).LastIndexOf("\") + 1) & """,""" &
+                         System.IO.Path.GetDirectoryName(FSEPath).Remove(0, System.IO.Path.GetDirectoryName(FSEPath).LastIndexOf(System.IO.Path.DirectorySeparatorChar) + 1) & """,""" &
                          Join(StyleMergeList.ToArray, ",") & """,""" &
                          System.IO.Path.GetDirectoryName(FSEPath) & """" & vbCrLf
 

@@ -92,7 +92,7 @@ Public Class BackupTests
             Dim album = columns(lines(1))
             Assert.Equal(15, album.Length)
             Assert.Equal({"The """"Q"""" Band", "Say """"Hi""""", "3", "3", "1", "1", "20121125", "20090007", "rock-id", "16", "44100", "FLAC"}, album.Take(12).ToArray())
-            Assert.Equal("Guitar,Rock - Indie - Britpop", album(13))
+            Assert.Equal({"quoted", "Guitar,Rock - Indie - Britpop"}, album.Skip(12).Take(2).ToArray())
         End Using
     End Sub
 
