@@ -80,11 +80,9 @@ Public Class BackupTests
 
     <Fact>
     Public Sub CsvLinesQuoteEveryFieldAndPadTheDates()
-        Using form = Harness.Open()
-            form.rbMode3.Checked = True
-            form.txtFolderPath.Text = Path.Combine(Path.GetTempPath(), "eldelin-quoted-" & Guid.NewGuid().ToString("N"))
-            BackupFolder.Add(form.txtFolderPath.Text, "quoted", BackupFolder.Album("The \""Q\"" Band", "Say \""Hi\""", 1, "1", "FLAC", month:=""))
-            form.btnScanBackup.PerformClick()
+        Dim folder = Path.Combine(Path.GetTempPath(), "eldelin-quoted-" & Guid.NewGuid().ToString("N"))
+        BackupFolder.Add(folder, "quoted", BackupFolder.Album("The \""Q\"" Band", "Say \""Hi\""", 1, "1", "FLAC", month:=""))
+        Using form = Harness.ScanBackup(folder)
             form.btnCreateCSV.PerformClick()
             Dim lines = File.ReadAllLines(Path.Combine(form.txtFolderPath.Text, "backup-albums.csv"))
             Dim columns = Function(line As String) Text.RegularExpressions.Regex.Matches(line, "(^|,)""((?:[^""]|"""")*)""").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(2).Value).ToArray()

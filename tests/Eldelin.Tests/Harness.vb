@@ -8,11 +8,11 @@ Public Module Harness
         Return form
     End Function
 
-    ''' <summary>Opens the form in Backup mode on a new backup folder, and scans it.</summary>
-    Public Function ScanBackup() As Eldelin.frmMain
+    ''' <summary>Opens the form in Backup mode on the given backup folder (a new one by default), and scans it.</summary>
+    Public Function ScanBackup(Optional folder As String = Nothing) As Eldelin.frmMain
         Dim form = Open()
         form.rbMode3.Checked = True
-        form.txtFolderPath.Text = BackupFolder.Make()
+        form.txtFolderPath.Text = If(folder, BackupFolder.Make())
         form.btnScanBackup.PerformClick()
         Return form
     End Function
