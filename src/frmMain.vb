@@ -671,9 +671,10 @@ Public Class frmMain
                 Else
 
                     If My.Computer.FileSystem.FileExists(System.IO.Path.GetDirectoryName(FSEPath) & "\" & artworkName) Then
-                        Dim fs As New System.IO.FileStream(System.IO.Path.GetDirectoryName(FSEPath) & "\" & artworkName, IO.FileMode.Open, IO.FileAccess.Read)
-                        pbCover.Image = Image.FromStream(fs)
-                        fs.Close()
+                        Using fs As New System.IO.FileStream(System.IO.Path.GetDirectoryName(FSEPath) & "\" & artworkName, IO.FileMode.Open, IO.FileAccess.Read)
+                            ' The copy keeps the image usable once the file is closed.
+                            pbCover.Image = New System.Drawing.Bitmap(Image.FromStream(fs))
+                        End Using
                     Else
                         pbCover.Image = Nothing
                     End If
