@@ -880,8 +880,8 @@ Public Class frmMain
 
         Dim scanCount As Integer = 0
         Dim TargetCSVPath As String = ""
-        Dim BreadthNode As TreeNode
         Dim ArtistNode As TreeNode
+        Dim AlbumNode As TreeNode
 
 
         If TreeView1.Nodes.Count = 0 Then
@@ -941,13 +941,13 @@ Public Class frmMain
             End Try
 
 
-            For Each BreadthNode In TreeView1.Nodes
+            For Each ArtistNode In TreeView1.Nodes
                 If Running = 0 Then Exit For
-                For Each ArtistNode In BreadthNode.Nodes
+                For Each AlbumNode In ArtistNode.Nodes
                     If Running = 0 Then Exit For
                     scanCount = scanCount + 1
 
-                    ReadFSEFile(ArtistNode.Name, "csv")
+                    ReadFSEFile(AlbumNode.Name, "csv")
 
                     ' The total is albumCount from the last scan.
                     lblAlbumProgress.Text = "Artists: " & Str(artistCount) & ", Exporting Album: " & scanCount & " of " & Str(albumCount)
