@@ -342,19 +342,19 @@ Public Class frmMain
 
         If Running = 0 Then Exit Sub
 
-        Dim file As String
+        Dim subFolder As String
         Dim tempfileName As String
 
         Try
-            For Each file In System.IO.Directory.GetDirectories(FolderName)
-                For Each tempfileName In System.IO.Directory.GetFiles(file, "durable.fse")
+            For Each subFolder In System.IO.Directory.GetDirectories(FolderName)
+                For Each tempfileName In System.IO.Directory.GetFiles(subFolder, "durable.fse")
                     QAalbumCount = QAalbumCount + 1
                     If QAalbumCount Mod 100 = 0 Then
                         Application.DoEvents()
                         lblAlbumProgress.Text = "Found: " & Str(QAalbumCount) & " albums so far"
                     End If
                 Next
-                CountStoresFSE(file)
+                CountStoresFSE(subFolder)
             Next
         Catch ex As Exception
         End Try
@@ -369,16 +369,16 @@ Public Class frmMain
 
         If Running = 0 Then Exit Sub
 
-        Dim file As String
+        Dim subFolder As String
         Dim tempfileName As String
         Try
-            For Each file In System.IO.Directory.GetDirectories(FolderName)
+            For Each subFolder In System.IO.Directory.GetDirectories(FolderName)
 
-                For Each tempfileName In System.IO.Directory.GetFiles(file, "durable.fse")
+                For Each tempfileName In System.IO.Directory.GetFiles(subFolder, "durable.fse")
                     ScanFSEFile(tempfileName)
 
                 Next
-                ReadStoresFSE(file)
+                ReadStoresFSE(subFolder)
             Next
         Catch ex As Exception
             DebugMessage(ex.Message)
