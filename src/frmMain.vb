@@ -683,12 +683,7 @@ Public Class frmMain
 
                 If pbCover.Image IsNot Nothing Then
 
-                    Dim sWidth As String
-                    Dim sHeight As String
-                    sWidth = pbCover.Image.Width.ToString
-                    sHeight = pbCover.Image.Height.ToString
-
-                    lblCoverSize.Text = "Size: " & sWidth & "x" & sHeight
+                    lblCoverSize.Text = "Size: " & pbCover.Image.Width & "x" & pbCover.Image.Height
 
                 Else
 
@@ -727,8 +722,7 @@ Public Class frmMain
     Public Function RegExpVal(ByVal strPattern As String, ByVal strString As String) As String
         Dim MyRegExp As New Regex(strPattern)
         Dim ourMatch As Match = MyRegExp.Match(strString)
-        Dim strReturnValue As String = ourMatch.Groups(1).Value
-        RegExpVal = strReturnValue
+        RegExpVal = ourMatch.Groups(1).Value
     End Function
     ''' <summary>
     ''' Returns group 1 of every non-overlapping match in file order, or an empty list when nothing
@@ -737,12 +731,12 @@ Public Class frmMain
     Public Function RegExpValArr(ByVal strPattern As String, ByVal strString As String) As ArrayList
         Dim MyRegExp As New Regex(strPattern)
         Dim ourMatches As MatchCollection = MyRegExp.Matches(strString)
-        Dim xx As New ArrayList
+        Dim aryListOut As New ArrayList
 
         For Each ourMatch As Match In ourMatches
-            xx.Add(ourMatch.Groups(1).ToString)
+            aryListOut.Add(ourMatch.Groups(1).ToString)
         Next
-        Return xx
+        Return aryListOut
     End Function
 
     '-------------------Browser Mode------------------
