@@ -270,7 +270,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message)
-            DebugMessage(ex.Message & "")
+            DebugMessage(ex.Message)
         End Try
 
         ' This total counts every core line, including those the store filter later skips, so a
@@ -293,7 +293,7 @@ Public Class frmMain
             TheFullFSEPath = albums.GetValue(0).ToString & albums.GetValue(0).ToString.TrimEnd("/").Substring(albums.GetValue(0).ToString.TrimEnd("/").LastIndexOf("/") + 1) & ".fse"
             ' Spaces are removed, so "[ 1 / 2 ]" becomes "[1/2]". A single disc "[1/1]" is
             ' dropped, and anything else is shown as " [1/2]".
-            Dim DiskNumber As String = albums.GetValue(2).ToString.Substring(albums.GetValue(2).ToString.LastIndexOf("[") + 0).Replace(" ", "")
+            Dim DiskNumber As String = albums.GetValue(2).ToString.Substring(albums.GetValue(2).ToString.LastIndexOf("[")).Replace(" ", "")
 
             If DiskNumber = "[1/1]" Then
                 DiskNumber = ""
@@ -515,11 +515,11 @@ Public Class frmMain
             releaseFullDateExp = RegExpVal("ReleaseDate {(.*?)}", fseFileConent)
             ' Dates are zero-padded to yyyyMMdd: Year 2009, Month 3, Day 7 gives "20090307". A
             ' missing date gives "00000000".
-            releaseFullDate = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", releaseFullDateExp).ToString, 4) & Microsoft.VisualBasic.Right("00" & RegExpVal("Month (.*?)¬", releaseFullDateExp).ToString, 2) & Microsoft.VisualBasic.Right("00" & RegExpVal("Day (.*?)¬", releaseFullDateExp).ToString, 2)
-            releaseYearOnly = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", releaseFullDateExp).ToString, 4)
+            releaseFullDate = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", releaseFullDateExp), 4) & Microsoft.VisualBasic.Right("00" & RegExpVal("Month (.*?)¬", releaseFullDateExp), 2) & Microsoft.VisualBasic.Right("00" & RegExpVal("Day (.*?)¬", releaseFullDateExp), 2)
+            releaseYearOnly = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", releaseFullDateExp), 4)
 
             importDateExp = RegExpVal("ImportDate {(.*?)}", fseFileConent)
-            importFullDate = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", importDateExp).ToString, 4) & Microsoft.VisualBasic.Right("00" & RegExpVal("Month (.*?)¬", importDateExp).ToString, 2) & Microsoft.VisualBasic.Right("00" & RegExpVal("Day (.*?)¬", importDateExp).ToString, 2)
+            importFullDate = Microsoft.VisualBasic.Right("0000" & RegExpVal("Year (.*?)¬", importDateExp), 4) & Microsoft.VisualBasic.Right("00" & RegExpVal("Month (.*?)¬", importDateExp), 2) & Microsoft.VisualBasic.Right("00" & RegExpVal("Day (.*?)¬", importDateExp), 2)
 
             ' Web copies hold unquoted tag values. Sorting keeps the tag order the same in both
             ' display and CSV.
@@ -629,7 +629,7 @@ Public Class frmMain
                 lstAlbumDetails.Visible = True
                 lstAlbumDetails.Items.Add("Artist: " & releaseDir)
                 lstAlbumDetails.Items.Add("Album: " & releaseName)
-                lstAlbumDetails.Items.Add("Disk: " & MediaNumber + " of " & MediaCount & "")
+                lstAlbumDetails.Items.Add("Disk: " & MediaNumber + " of " & MediaCount)
                 lstAlbumDetails.Items.Add("Release date: " & releaseFullDate)
                 lstAlbumDetails.Items.Add("Track count: " & trackTitles.Count)
                 lstAlbumDetails.Items.Add("Track type: " & albumType)
