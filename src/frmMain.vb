@@ -256,7 +256,7 @@ Public Class frmMain
         ' yields an empty list, so nothing is added.
         Dim coreList As ArrayList = GetFSEPage("http://" & coreIP & "/debug/textalbums")
         Dim TheReleaseDirectory, TheReleaseName, TheFullLine, TheFullFSEPath As String
-        Dim albums() As Object
+        Dim albumFields() As Object
         Dim ii As Integer
 
         Try
@@ -274,7 +274,7 @@ Public Class frmMain
         End Try
 
         ' This total counts every core line, including those the store filter later skips, so a
-        ' Store scan shows "n of all core albums".
+        ' Store scan shows "n of all core albumFields".
         QAalbumCount = coreList.Count
 
         DebugMessage("Albums found in core: " & coreList.Count)
@@ -285,15 +285,15 @@ Public Class frmMain
         For ii = 0 To coreList.Count - 1
 
             TheFullLine = coreList.Item(ii)
-            albums = Split(TheFullLine, vbTab)
-            TheReleaseDirectory = albums.GetValue(1).ToString.Trim
+            albumFields = Split(TheFullLine, vbTab)
+            TheReleaseDirectory = albumFields.GetValue(1).ToString.Trim
             ' Field 2 must contain a "[" with a character before it, e.g. "Blue [1/2]" gives
             ' "Blue". Without one, Substring throws outside any Try and ends the scan.
-            TheReleaseName = albums.GetValue(2).ToString.Substring(0, albums.GetValue(2).ToString.LastIndexOf("[") - 1)
-            TheFullFSEPath = albums.GetValue(0).ToString & albums.GetValue(0).ToString.TrimEnd("/").Substring(albums.GetValue(0).ToString.TrimEnd("/").LastIndexOf("/") + 1) & ".fse"
+            TheReleaseName = albumFields.GetValue(2).ToString.Substring(0, albumFields.GetValue(2).ToString.LastIndexOf("[") - 1)
+            TheFullFSEPath = albumFields.GetValue(0).ToString & albumFields.GetValue(0).ToString.TrimEnd("/").Substring(albumFields.GetValue(0).ToString.TrimEnd("/").LastIndexOf("/") + 1) & ".fse"
             ' Spaces are removed, so "[ 1 / 2 ]" becomes "[1/2]". A single disc "[1/1]" is
             ' dropped, and anything else is shown as " [1/2]".
-            Dim DiskNumber As String = albums.GetValue(2).ToString.Substring(albums.GetValue(2).ToString.LastIndexOf("[")).Replace(" ", "")
+            Dim DiskNumber As String = albumFields.GetValue(2).ToString.Substring(albumFields.GetValue(2).ToString.LastIndexOf("[")).Replace(" ", "")
 
             If DiskNumber = "[1/1]" Then
                 DiskNumber = ""
