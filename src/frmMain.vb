@@ -274,7 +274,7 @@ Public Class frmMain
         End Try
 
         ' This total counts every core line, including those the store filter later skips, so a
-        ' Store scan shows "n of all core albumFields".
+        ' Store scan shows "n of all core albums".
         QAalbumCount = coreList.Count
 
         DebugMessage("Albums found in core: " & coreList.Count)
@@ -1100,8 +1100,8 @@ Public Class frmMain
     ''' </summary>
     Private Sub ReadTags()
 
-        Dim TagLinks As ArrayList
-        Dim TagList As ArrayList
+        Dim TableList As ArrayList
+        Dim ColList As ArrayList
         Dim iii As Integer
         Dim FullHTML As String
         Dim TagCode As String
@@ -1115,12 +1115,12 @@ Public Class frmMain
         FullHTML = FullHTML.Replace(vbLf, "¬")
 
         Dim StartCode As String = RegExpVal("Disks</h2><table width='80%' border='1' cellpadding='4' cellspacing='0'>(.*?)</table>", FullHTML)
-        TagLinks = RegExpValArr("<tr>(.*?)</tr>", StartCode)
-        For iii = 0 To TagLinks.Count - 1
+        TableList = RegExpValArr("<tr>(.*?)</tr>", StartCode)
+        For iii = 0 To TableList.Count - 1
 
-            TagList = RegExpValArr("<td>(.*?)</td>", TagLinks(iii))
+            ColList = RegExpValArr("<td>(.*?)</td>", TableList(iii))
 
-            TagCode = GetWebPage("http://" & TagList(2).ToString & ":9080/Music/music2/tagindex.fse")
+            TagCode = GetWebPage("http://" & ColList(2).ToString & ":9080/Music/music2/tagindex.fse")
             TagCode = TagCode.Replace(vbLf, "¬")
 
             Dim TagCodeData As ArrayList = RegExpValArr("Tags {¬\s+Id (.*?)}", TagCode)
